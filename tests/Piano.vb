@@ -1,0 +1,49 @@
+Imports System.Reflection
+
+''' <summary>
+''' Opens Form1 as the program does and raises on its controls the events that a user raises.
+''' What the program sends to the MIDI output is read from the MIDI_OUT file of stubs/winmm.c.
+''' </summary>
+Module Piano
+
+    Public ReadOnly MidiOut As String = IO.Path.Combine(IO.Path.GetTempPath(), "AcordesMusicais.Tests." & Process.GetCurrentProcess().Id & ".midi")
+    Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+    Function Open(Optional culture As String = "") As Form1
+        Environment.SetEnvironmentVariable("MIDI_OUT", MidiOut)
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(culture)
+        Dim form As New Form1
+        form.Show()
+        Application.DoEvents()
+        Return form
+    End Function
+
+    ''' <summary>A private field of Form1; a WithEvents field is named with a leading underscore.</summary>
+    Function Field(Of T)(form As Form1, name As String) As T
+        Return CType(GetType(Form1).GetField(name, Hidden).GetValue(form), T)
+    End Function
+
+    Function Key(form As Form1, index As Integer) As Label
+        Return Field(Of Label())(form, "lblTeclas")(index)
+    End Function
+
+    Sub Raise(control As Control, onEvent As String, e As EventArgs)
+        GetType(Control).GetMethod(onEvent, Hidden).Invoke(control, {e})
+    End Sub
+
+    ''' <summary>The MIDI messages sent while the action runs.</summary>
+    Function Sent(action As Action) As String()
+        Dim before As Integer = If(IO.File.Exists(MidiOut), IO.File.ReadAllLines(MidiOut).Length, 0)
+        action()
+        Return IO.File.ReadAllLines(MidiOut).Skip(before).ToArray()
+    End Function
+
+    Function Press(form As Form1, index As Integer) As String()
+        Return Sent(Sub() Raise(Key(form, index), "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)))
+    End Function
+
+    Function Release(form As Form1, index As Integer) As String()
+        Return Sent(Sub() Raise(Key(form, index), "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)))
+    End Function
+
+End Module

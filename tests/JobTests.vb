@@ -15,4 +15,21 @@ Public Class JobTests
         End Using
     End Sub
 
+    <Fact>
+    Sub Drag_ReleasesTheHeldKeyAndPlaysTheKeyUnderTheCursor()
+        Using form = Open()
+            Dim mouse = GetType(Form1).Assembly.GetType("Acordes_Musicais.MouseEventsAcordes")
+            MovePointer(Key(form, 1), 16, 150)
+            Dim played = Sent(Sub()
+                                  mouse.GetMethod("EventoDownAcordes").Invoke(Nothing, Nothing)
+                                  Pump()
+                                  MovePointer(Key(form, 3), 16, 150)
+                                  Pump()
+                                  mouse.GetMethod("EventoUpAcordes").Invoke(Nothing, Nothing)
+                                  Pump()
+                              End Sub)
+            Assert.Equal({"0000C0", "0000C0", "7F2290", "002280", "0000C0", "0000C0", "7F2490", "002480"}, played)
+        End Using
+    End Sub
+
 End Class

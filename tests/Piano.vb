@@ -8,6 +8,10 @@ Module Piano
 
     Public ReadOnly MidiOut As String = IO.Path.Combine(IO.Path.GetTempPath(), "AcordesMusicais.Tests." & Process.GetCurrentProcess().Id & ".midi")
     Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+    Private Declare Function XOpenDisplay Lib "libX11.so.6" (name As IntPtr) As IntPtr
+    Private Declare Function XDefaultRootWindow Lib "libX11.so.6" (display As IntPtr) As IntPtr
+    Private Declare Function XWarpPointer Lib "libX11.so.6" (display As IntPtr, source As IntPtr, destination As IntPtr, sourceX As Integer, sourceY As Integer, sourceWidth As UInteger, sourceHeight As UInteger, x As Integer, y As Integer) As Integer
+    Private Declare Function XCloseDisplay Lib "libX11.so.6" (display As IntPtr) As Integer
 
     Function Open(Optional culture As String = "") As Form1
         Environment.SetEnvironmentVariable("MIDI_OUT", MidiOut)
@@ -29,6 +33,26 @@ Module Piano
 
     Sub Raise(control As Control, onEvent As String, e As EventArgs)
         GetType(Control).GetMethod(onEvent, Hidden).Invoke(control, {e})
+    End Sub
+
+    ''' <summary>
+    ''' Moves the pointer as a mouse does, through the X server alone (setting Cursor.Position makes
+    ''' Mono raise a MouseMove of its own besides the server's).
+    ''' </summary>
+    Sub MovePointer(control As Control, x As Integer, y As Integer)
+        Dim display As IntPtr = XOpenDisplay(IntPtr.Zero)
+        Dim target As Point = control.PointToScreen(New Point(x, y))
+        XWarpPointer(display, IntPtr.Zero, XDefaultRootWindow(display), 0, 0, 0, 0, target.X, target.Y)
+        XCloseDisplay(display)
+    End Sub
+
+    ''' <summary>Lets the program handle, for a second, the X events that reach it.</summary>
+    Sub Pump()
+        Dim until As Date = Date.Now.AddSeconds(1)
+        Do
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop While Date.Now < until
     End Sub
 
     ''' <summary>The MIDI messages sent while the action runs.</summary>

@@ -129,9 +129,8 @@ Public Class Form1
         'Dispositivos MidiOut the System 
         NativeMethodsAcordes.midiOutOpen(hMidiOut, -1, CType(0, IntPtr), CType(0, IntPtr), 0)
 
-        ' Portuguese with sharps is used unless the current culture name contains "EN".
-        ' String.Contains compares case-sensitively.
-        If Lingúa.Contains("EN") Then
+        ' Portuguese with sharps is used unless the current culture name contains "en", in any case.
+        If Lingúa.ToUpper.Contains("EN") Then
             FuncMudaParaENsus()
         Else
             FuncMudaParaPTsus()
@@ -624,8 +623,7 @@ Public Class Form1
             .BackColor = Color.FromArgb(10, 10, 10)
             .Visible = False
         End With
-        ' "M6M" and "m6M" have rows in EstruturaDosIntervalos_Mouse but are not offered here.
-        Dim lbItems() As String = {"No Chords", "M", "M+", "M6J", "M7", "M(5m)7m", "M(5m)7Dim", "m", "m+", "m6J", "m7", "m(5m)7m", "m(5m)7Dim"}
+        Dim lbItems() As String = {"No Chords", "M", "M+", "M6J", "M6M", "M7", "M(5m)7m", "M(5m)7Dim", "m", "m+", "m6J", "m6M", "m7", "m(5m)7m", "m(5m)7Dim"}
         With ChordsComboBox
             .BeginUpdate()
             .AutoCompleteMode = AutoCompleteMode.None
@@ -659,7 +657,7 @@ Public Class Form1
     ''' Same text-reset rule as the instrument box, using StrSoloChord.
     ''' </summary>
     Private Sub SoloComboBoxChords_KeyUp(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim cueText = "Solo Instrument List"
+        Dim cueText = "Chords List"
         If ChordsComboBox.Text <> cueText Or ChordsComboBox.Text <> StrSoloChord Then
             If StrSoloChord <> "" Then
                 ChordsComboBox.Text = ""
@@ -672,7 +670,7 @@ Public Class Form1
         End If
     End Sub
     Private Sub SoloComboBoxChords_KeyPress(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim cueText = "Solo Instrument List"
+        Dim cueText = "Chords List"
         If ChordsComboBox.Text <> cueText Or ChordsComboBox.Text <> StrSoloChord Then
             If StrSoloChord <> "" Then
                 ChordsComboBox.Text = ""

@@ -7,6 +7,7 @@ Imports System.Reflection
 Module Piano
 
     Public ReadOnly MidiOut As String = IO.Path.Combine(IO.Path.GetTempPath(), "AcordesMusicais.Tests." & Process.GetCurrentProcess().Id & ".midi")
+    Public ReadOnly LeftButton As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
     Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
     Private Declare Function XOpenDisplay Lib "libX11.so.6" (name As IntPtr) As IntPtr
     Private Declare Function XDefaultRootWindow Lib "libX11.so.6" (display As IntPtr) As IntPtr
@@ -63,11 +64,11 @@ Module Piano
     End Function
 
     Function Press(form As Form1, index As Integer) As String()
-        Return Sent(Sub() Raise(Key(form, index), "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)))
+        Return Sent(Sub() Raise(Key(form, index), "OnMouseDown", LeftButton))
     End Function
 
     Function Release(form As Form1, index As Integer) As String()
-        Return Sent(Sub() Raise(Key(form, index), "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)))
+        Return Sent(Sub() Raise(Key(form, index), "OnMouseUp", LeftButton))
     End Function
 
 End Module

@@ -29,4 +29,15 @@ Public Class RuleTests
         End Using
     End Sub
 
+    <Fact>
+    Sub Chord_AtTheTopKeyPlaysAndReleasesTheNotesPastTheKeyboard()
+        Using form = Open()
+            Field(Of ComboBox)(form, "_ChordsComboBox").Text = "M"
+            Assert.Equal({"7F5E90", "7F6290", "7F6590"}, Press(form, 61).Where(Function(m) m.EndsWith("90")))
+            Assert.Equal(Color.Gray, Key(form, 61).BackColor)
+            Assert.Equal({"005E80", "006280", "006580"}, Release(form, 61))
+            Assert.Equal(Color.White, Key(form, 61).BackColor)
+        End Using
+    End Sub
+
 End Class

@@ -43,16 +43,14 @@ static void *send_in_turn(void *argument)
     pthread_mutex_unlock(&lock);
 
     Display *display = XOpenDisplay(NULL);
-    if (display != NULL) {
-        if (event->flags & MOUSEEVENTF_LEFTUP)
-            XTestFakeButtonEvent(display, Button1, False, CurrentTime);
-        if (event->flags & MOUSEEVENTF_LEFTDOWN) {
-            wait_until_ungrabbed(display);
-            XTestFakeButtonEvent(display, Button1, True, CurrentTime);
-        }
-        XSync(display, False);
-        XCloseDisplay(display);
+    if (event->flags & MOUSEEVENTF_LEFTUP)
+        XTestFakeButtonEvent(display, Button1, False, CurrentTime);
+    if (event->flags & MOUSEEVENTF_LEFTDOWN) {
+        wait_until_ungrabbed(display);
+        XTestFakeButtonEvent(display, Button1, True, CurrentTime);
     }
+    XSync(display, False);
+    XCloseDisplay(display);
 
     pthread_mutex_lock(&lock);
     served++;
@@ -70,8 +68,6 @@ void mouse_event(unsigned int dwFlags, unsigned int dx, unsigned int dy, unsigne
     event->turn = issued++;
     event->flags = dwFlags;
     pthread_mutex_unlock(&lock);
-    if (pthread_create(&thread, NULL, send_in_turn, event) == 0)
-        pthread_detach(thread);
-    else
-        send_in_turn(event);
+    pthread_create(&thread, NULL, send_in_turn, event);
+    pthread_detach(thread);
 }

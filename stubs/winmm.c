@@ -22,7 +22,7 @@ unsigned int midiOutOpen(void **lphMidiOut, int uDeviceID, void *dwCallback, voi
 
 unsigned int midiOutShortMsg(void *hMidiOut, int dwMsg)
 {
-    if (hMidiOut != &output || output == NULL)
+    if (hMidiOut != &output)
         return MMSYSERR_INVALHANDLE;
     fprintf(output, "%06X\n", (unsigned int)dwMsg & 0xFFFFFF);
     fflush(output);

@@ -312,7 +312,9 @@ Public Class Form1
         ChangeInstrument(Instrument1InMemory)
         ' The key index becomes a MIDI note number by adding 21 plus 12 per octave. Key 1 in
         ' octave 1 gives 1 + 21 + 12 = 34, and each octave step moves every key up 12 semitones.
+        ' MIDI notes end at 127, so the upper keys of the higher octaves have no note to send.
         Note = CInt(Note + (21 + 12 * bOct))
+        If Note > 127 Then Return True
         ' Packs a short MIDI message with the status byte lowest, then the note, then the
         ' velocity. Note 34 at velocity 127 gives 127*&H10000 + 34*&H100 + &H90 = &H7F2290, and
         ' &H90 is note-on on channel 0.
@@ -326,6 +328,7 @@ Public Class Form1
                                    ByVal bOct As Integer) As Boolean
 
         Note = CInt(Note + (21 + 12 * bOct))
+        If Note > 127 Then Return True
         ' &H80 is note-off on channel 0 with velocity 0. It must get the same note and octave as
         ' the matching note-on or the note keeps sounding. Note 34 gives 34*&H100 + &H80 = &H2280.
         intMsg = Note * Convert.ToInt32(100, 16) + &H80

@@ -32,6 +32,11 @@ Public Class JobTests
             Raise(octaves(3), "OnMouseDown", LeftButton)
             Assert.Equal({3}, Enumerable.Range(1, 5).Where(Function(i) octaves(i).BackColor = Color.FromArgb(150, 150, 150)))
             Assert.Equal("7F3A90", Press(form, 1).Last())
+            Raise(octaves(5), "OnMouseDown", LeftButton)
+            ' Key 46 in octave 5 is note 127, the last that MIDI has, and key 47 would be 128.
+            Assert.Equal("7F7F90", Press(form, 46).Last())
+            Assert.Equal({"0000C0", "0000C0"}, Press(form, 47))
+            Assert.Empty(Release(form, 47))
         End Using
     End Sub
 

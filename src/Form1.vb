@@ -127,7 +127,7 @@ Public Class Form1
         'Info Text
         InfoText()
         'Dispositivos MidiOut the System 
-        NativeMethodsAcordes.midiOutOpen(hMidiOut, -1, CType(0, IntPtr), CType(0, IntPtr), 0)
+        NativeMethodsAcordes.midiOutOpen(hMidiOut, NativeMethodsAcordes.MIDI_MAPPER, IntPtr.Zero, IntPtr.Zero, NativeMethodsAcordes.CALLBACK_NULL)
 
         ' Portuguese with sharps is used unless the current culture name contains "en", in any case.
         If Lingúa.ToUpper.Contains("EN") Then
@@ -318,8 +318,8 @@ Public Class Form1
         ' Packs a short MIDI message with the status byte lowest, then the note, then the
         ' velocity. Note 34 at velocity 127 gives 127*&H10000 + 34*&H100 + &H90 = &H7F2290, and
         ' &H90 is note-on on channel 0.
-        intMsg = CInt(Volume) * Convert.ToInt32(10000, 16) + _
-                          Note * Convert.ToInt32(100, 16) + &H90
+        intMsg = Volume * &H10000 + _
+                          Note * &H100 + NativeMethodsAcordes.KeyOn
         ' midiOutShortMsg returns zero on success, so True here means the send failed.
         Return (NativeMethodsAcordes.midiOutShortMsg(hMidiOut, intMsg) <> 0)
     End Function
@@ -331,14 +331,14 @@ Public Class Form1
         If Note > 127 Then Return True
         ' &H80 is note-off on channel 0 with velocity 0. It must get the same note and octave as
         ' the matching note-on or the note keeps sounding. Note 34 gives 34*&H100 + &H80 = &H2280.
-        intMsg = Note * Convert.ToInt32(100, 16) + &H80
+        intMsg = Note * &H100 + NativeMethodsAcordes.KeyOff
         Return (NativeMethodsAcordes.midiOutShortMsg(hMidiOut, intMsg) <> 0)
     End Function
 
     Public Function ChangeInstrument(ByVal instCode As Integer) As Boolean
         ' instCode is 000-127  
 
-        intMsg = CInt(instCode) * Convert.ToInt32(100, 16) + &HC0
+        intMsg = instCode * &H100 + NativeMethodsAcordes.Instruments
         Return (NativeMethodsAcordes.midiOutShortMsg(hMidiOut, intMsg) <> 0)
     End Function
 

@@ -136,8 +136,6 @@ Public Class Form1
             FuncMudaParaPTsus()
         End If
 
-        Dim Applcat As String = System.IO.Path.GetFileNameWithoutExtension(My.Application.Info.AssemblyName) & "   " & RevisionX & "  By Rui Tavares   "
-
     End Sub
 
 
@@ -151,11 +149,11 @@ Public Class Form1
     Public Sub FlwPanel()
         With FlPanel
             .AutoScroll = True
-            .VerticalScroll.Visible() = False
-            .HorizontalScroll.SmallChange() = 20
-            .HorizontalScroll.LargeChange() = 500
-            .HorizontalScroll.Minimum() = 0
-            .HorizontalScroll.Maximum() = 8000
+            .VerticalScroll.Visible = False
+            .HorizontalScroll.SmallChange = 20
+            .HorizontalScroll.LargeChange = 500
+            .HorizontalScroll.Minimum = 0
+            .HorizontalScroll.Maximum = 8000
             .BorderStyle = BorderStyle.FixedSingle
             .Location = New Point(5, 20)
             .Size = New Point(850, 300)
@@ -200,7 +198,7 @@ Public Class Form1
                 'White Keys  
                 If numKeysWhite.Contains(InnerPosition) Then ' White Keys\
                     .Size = New Size(WhiteKeys)
-                    .BackColor() = Color.White
+                    .BackColor = Color.White
                     .ForeColor = Color.YellowGreen
                     .Font = New Font("Arial", 9, FontStyle.Bold)
                     .Location = New Point(WhiteKey.X + InnerPositionADD, WhiteKey.Y - 50)
@@ -211,7 +209,7 @@ Public Class Form1
                 End If
                 'Black Key
                 If numKeysBlack.Contains(InnerPosition) Then
-                    .BackColor() = Color.Black
+                    .BackColor = Color.Black
                     .Size = New Size(BlackKeys)
                     .ForeColor = Color.YellowGreen
                     .Font = New Font("Arial", 10, FontStyle.Bold)
@@ -313,7 +311,7 @@ Public Class Form1
         ' The key index becomes a MIDI note number by adding 21 plus 12 per octave. Key 1 in
         ' octave 1 gives 1 + 21 + 12 = 34, and each octave step moves every key up 12 semitones.
         ' MIDI notes end at 127, so the upper keys of the higher octaves have no note to send.
-        Note = CInt(Note + (21 + 12 * bOct))
+        Note = Note + (21 + 12 * bOct)
         If Note > 127 Then Return True
         ' Packs a short MIDI message with the status byte lowest, then the note, then the
         ' velocity. Note 34 at velocity 127 gives 127*&H10000 + 34*&H100 + &H90 = &H7F2290, and
@@ -327,7 +325,7 @@ Public Class Form1
     Public Function OffMusicalNote(ByVal Note As Integer,
                                    ByVal bOct As Integer) As Boolean
 
-        Note = CInt(Note + (21 + 12 * bOct))
+        Note = Note + (21 + 12 * bOct)
         If Note > 127 Then Return True
         ' &H80 is note-off on channel 0 with velocity 0. It must get the same note and octave as
         ' the matching note-on or the note keeps sounding. Note 34 gives 34*&H100 + &H80 = &H2280.
@@ -576,7 +574,7 @@ Public Class Form1
         If SoloComboBoxInstruments.Text <> cueText Then
             For intIndex As Integer = 0 To SoloComboBoxInstruments.Items.Count - 1
                 If SoloComboBoxInstruments.Text = SoloComboBoxInstruments.Items(intIndex).ToString Then
-                    Instrument1InMemory = CInt(Val(Mid(SoloComboBoxInstruments.Text.ToString, 1, 3)))
+                    Instrument1InMemory = CInt(Val(Mid(SoloComboBoxInstruments.Text, 1, 3)))
                     StrSoloInstrument = SoloComboBoxInstruments.Text
                     'String input 
                     Instrument1InMemory = CInt(Val(Mid(StrSoloInstrument, 1, 3)))
@@ -693,13 +691,13 @@ Public Class Form1
         If ChordsComboBox.Text <> cueText Then
             For intIndex As Integer = 0 To ChordsComboBox.Items.Count - 1
                 If ChordsComboBox.Text = ChordsComboBox.Items(intIndex).ToString Then
-                    ChordInMemory = ChordsComboBox.Text.ToString
+                    ChordInMemory = ChordsComboBox.Text
                     StrSoloChord = ChordsComboBox.Text
                     'String input 
                     ChordInMemory = StrSoloChord
                     ChordsName = ChordInMemory
                     LblChordInfo.Text = StrSoloChord
-                    LblcomboInfo.Text = ChordInMemory.ToString
+                    LblcomboInfo.Text = ChordInMemory
                     MuteKey = True
                 End If
             Next
@@ -767,14 +765,12 @@ Public Class Form1
         lblOctave(Index).BackColor = Color.FromArgb(150, 150, 150)
         lblOctave(Index).ForeColor = Color.FromArgb(10, 10, 10)
         'Mandar Para a variável
-        Octave = CType(Index, Byte)
+        Octave = Index
     End Sub
     Private Sub lblOctave_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim Index As Integer = Array.IndexOf(lblOctave, sender)
         Me.Cursor = Cursors.Hand
     End Sub
     Private Sub lblOctave_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim Index As Integer = Array.IndexOf(lblOctave, sender)
         Me.Cursor = Cursors.Default
     End Sub
 #End Region
@@ -961,28 +957,21 @@ Public Class Form1
                         ' Exit For stops the row search once the notes of the first row named
                         ' ChordsName are sent.
                         If QuickPlay = 3 Then
-                            Dim b1 As Integer = Intervalos(IndexChordString, 0)
-                            Dim b2 As Integer = Intervalos(IndexChordString, 1)
-                            Dim b3 As Integer = Intervalos(IndexChordString, 2)
-                            PlayMusicalNote(CType(b1, Byte), VolumeKey, Octave)
-                            PlayMusicalNote(CType(b2, Byte), VolumeKey, Octave)
-                            PlayMusicalNote(CType(b3, Byte), VolumeKey, Octave)
+                            PlayMusicalNote(Intervalos(IndexChordString, 0), VolumeKey, Octave)
+                            PlayMusicalNote(Intervalos(IndexChordString, 1), VolumeKey, Octave)
+                            PlayMusicalNote(Intervalos(IndexChordString, 2), VolumeKey, Octave)
                             Exit For
                         ElseIf QuickPlay = 4 Then
-                            Dim b1 As Integer = Intervalos(IndexChordString, 0)
-                            Dim b2 As Integer = Intervalos(IndexChordString, 1)
-                            Dim b3 As Integer = Intervalos(IndexChordString, 2)
-                            Dim b4 As Integer = Intervalos(IndexChordString, 3)
-                            PlayMusicalNote(CType(b1, Byte), VolumeKey, Octave)
-                            PlayMusicalNote(CType(b2, Byte), VolumeKey, Octave)
-                            PlayMusicalNote(CType(b3, Byte), VolumeKey, Octave)
-                            PlayMusicalNote(CType(b4, Byte), VolumeKey, Octave)
+                            PlayMusicalNote(Intervalos(IndexChordString, 0), VolumeKey, Octave)
+                            PlayMusicalNote(Intervalos(IndexChordString, 1), VolumeKey, Octave)
+                            PlayMusicalNote(Intervalos(IndexChordString, 2), VolumeKey, Octave)
+                            PlayMusicalNote(Intervalos(IndexChordString, 3), VolumeKey, Octave)
                             Exit For
                         End If
                     End If
                 Next
             ElseIf ChordsName = "No Chords" Or ChordsName = "" Then
-                PlayMusicalNote(CType(Fundamental, Byte), VolumeKey, Octave)
+                PlayMusicalNote(Fundamental, VolumeKey, Octave)
                 If numKeysWhite.Contains(Fundamental) Then lblTeclas(Fundamental).BackColor = Color.Gray
                 If numKeysBlack.Contains(Fundamental) Then lblTeclas(Fundamental).BackColor = Color.Gray
             End If
@@ -1004,7 +993,7 @@ Public Class Form1
                 If ChordsName = Tonalidades(IndexChordString, 0) Then
                     For InnerIndexIntv As Integer = 0 To 4
                         If Intervalos(IndexChordString, InnerIndexIntv) <> -1 Then
-                            OffMusicalNote(CType(Intervalos(IndexChordString, InnerIndexIntv), Byte), Octave)
+                            OffMusicalNote(Intervalos(IndexChordString, InnerIndexIntv), Octave)
                             If numKeysWhite.Contains(Intervalos(IndexChordString, InnerIndexIntv)) Then
                                 lblTeclas(Intervalos(IndexChordString, InnerIndexIntv)).BackColor = Color.White
                             Else
@@ -1040,7 +1029,7 @@ Public Class Form1
         Dim IndexKey As Integer = Array.IndexOf(lblTeclas, sender)
         ' These are form-client coordinates, and the Y 130 to 330 and X 30 to 1000 bounds below
         ' use the same frame.
-        Dim MouseLoc As Point = New Point(Me.PointToClient(Cursor.Position).X, Me.PointToClient(Cursor.Position).Y)
+        Dim MouseLoc As Point = Me.PointToClient(Cursor.Position)
         Dim X As Integer = MouseLoc.X
         Dim Y As Integer = MouseLoc.Y
         Me.Cursor = Cursors.Hand
@@ -1078,7 +1067,7 @@ Public Class Form1
                     If ChordsName = Tonalidades(IndexChordString, 0) Then
                         For InnerIndexIntv As Integer = 0 To 4
                             If Intervalos(IndexChordString, InnerIndexIntv) <> -1 Then
-                                OffMusicalNote(CType(Intervalos(IndexChordString, InnerIndexIntv), Byte), Octave)
+                                OffMusicalNote(Intervalos(IndexChordString, InnerIndexIntv), Octave)
                                 If numKeysWhite.Contains(Intervalos(IndexChordString, InnerIndexIntv)) Then
                                     lblTeclas(Intervalos(IndexChordString, InnerIndexIntv)).BackColor = Color.White
                                 Else

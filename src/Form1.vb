@@ -92,8 +92,8 @@ Public Class Form1
     Private LblInstInfo As New Label
     Private WithEvents txtInfoChords As New TextBox With {.BackColor = Color.Black, _
                                                           .ForeColor = Color.LightGoldenrodYellow}
-    Dim RevisionX As String = "Version 1.0.0"
-    Private ApplicationTitle As String = System.IO.Path.GetFileNameWithoutExtension(My.Application.Info.AssemblyName) & "   " & RevisionX & "  By Rui Tavares   "
+    Dim Revision As String = "Version 1.0.0"
+    Private ApplicationTitle As String = System.IO.Path.GetFileNameWithoutExtension(My.Application.Info.AssemblyName) & "   " & Revision & "  By Rui Tavares   "
     ''' <summary>
     ''' This is True between mouse-down and mouse-up on a key. MouseMove and MouseLeave use it to
     ''' tell a drag from a hover.
@@ -113,7 +113,7 @@ Public Class Form1
     Private Sub Acordes_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         AutoSize = True
         'Create The Panel
-        FlwPanel()
+        CreatePanel()
         'Music KeyBoard 
         CreateMusicalKeyBoard()
         'Oitavas 1 to 5
@@ -146,7 +146,7 @@ Public Class Form1
     ''' The panel is 850 wide while the keys and buttons reach past X 1100, so AutoScroll gives a
     ''' horizontal scrollbar to reach them.
     ''' </summary>
-    Public Sub FlwPanel()
+    Public Sub CreatePanel()
         With FlPanel
             .AutoScroll = True
             .VerticalScroll.Visible = False
@@ -172,12 +172,11 @@ Public Class Form1
         'Music Keys KeyBoard     
 
         'Piano Black and White Keys
-        Dim WhiteKeys As Point = New Point(33, 200)
-        Dim BlackKeys As Point = New Point(23, 110)
+        Dim WhiteKeySize As Size = New Size(33, 200)
+        Dim BlackKeySize As Size = New Size(23, 110)
 
-        ' WhiteKeys and BlackKeys above are sizes; WhiteKey and BlackKey are base locations.
-        Dim WhiteKey As Point = New Point(45, 130)
-        Dim BlackKey As Point = New Point(35, 130)
+        Dim WhiteKeyLocation As Point = New Point(45, 130)
+        Dim BlackKeyLocation As Point = New Point(35, 130)
         Dim strPitch As String = ""
         Dim noteIndex As Integer = 0 'note number
 
@@ -197,11 +196,11 @@ Public Class Form1
                 .BorderStyle = BorderStyle.FixedSingle
                 'White Keys  
                 If numKeysWhite.Contains(InnerPosition) Then ' White Keys\
-                    .Size = New Size(WhiteKeys)
+                    .Size = WhiteKeySize
                     .BackColor = Color.White
                     .ForeColor = Color.YellowGreen
                     .Font = New Font("Arial", 9, FontStyle.Bold)
-                    .Location = New Point(WhiteKey.X + InnerPositionADD, WhiteKey.Y - 50)
+                    .Location = New Point(WhiteKeyLocation.X + InnerPositionADD, WhiteKeyLocation.Y - 50)
                     ' Each white key advances the offset by 32 while being 33 wide, so neighbours
                     ' share a border pixel.
                     InnerPositionADD += 32
@@ -210,13 +209,13 @@ Public Class Form1
                 'Black Key
                 If numKeysBlack.Contains(InnerPosition) Then
                     .BackColor = Color.Black
-                    .Size = New Size(BlackKeys)
+                    .Size = BlackKeySize
                     .ForeColor = Color.YellowGreen
                     .Font = New Font("Arial", 10, FontStyle.Bold)
                     ' The offset has already moved past the preceding white key, so the black key
                     ' straddles the joint. Key 1 sits at X 45 to 78, key 3 at 77 to 110, and black
                     ' key 2 at 67 to 90.
-                    .Location = New Point(BlackKey.X + InnerPositionADD, BlackKey.Y - 50)
+                    .Location = New Point(BlackKeyLocation.X + InnerPositionADD, BlackKeyLocation.Y - 50)
                 End If
             End With
             'Add to  Panel 
@@ -285,7 +284,7 @@ Public Class Form1
     ''' <summary>
     ''' Puts the info box back to the single-line chord display that InfoText sets up.
     ''' </summary>
-    Public Sub btnCode_MouseDoubleClick(Sender As Object, e As EventArgs) Handles txtInfoChords.DoubleClick
+    Public Sub txtInfoChords_DoubleClick(Sender As Object, e As EventArgs) Handles txtInfoChords.DoubleClick
         With txtInfoChords
             .Text = "O Seu Acorde :   "
             .Font = New Font("Arial", 12, FontStyle.Bold)
@@ -649,15 +648,15 @@ Public Class Form1
 
         '---Add Eventos
         'Evento Leave não serve de nada ...
-        AddHandler ChordsComboBox.TextChanged, AddressOf SoloComboBoxChords_TextChanged
-        AddHandler ChordsComboBox.KeyPress, AddressOf SoloComboBoxChords_KeyPress
-        AddHandler ChordsComboBox.KeyUp, AddressOf SoloComboBoxChords_KeyUp
+        AddHandler ChordsComboBox.TextChanged, AddressOf ChordsComboBox_TextChanged
+        AddHandler ChordsComboBox.KeyPress, AddressOf ChordsComboBox_KeyPress
+        AddHandler ChordsComboBox.KeyUp, AddressOf ChordsComboBox_KeyUp
         '---
     End Sub
     ''' <summary>
     ''' Same text-reset rule as the instrument box, using StrSoloChord.
     ''' </summary>
-    Private Sub SoloComboBoxChords_KeyUp(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ChordsComboBox_KeyUp(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim cueText = "Chords List"
         If ChordsComboBox.Text <> cueText Or ChordsComboBox.Text <> StrSoloChord Then
             If StrSoloChord <> "" Then
@@ -670,7 +669,7 @@ Public Class Form1
 
         End If
     End Sub
-    Private Sub SoloComboBoxChords_KeyPress(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ChordsComboBox_KeyPress(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim cueText = "Chords List"
         If ChordsComboBox.Text <> cueText Or ChordsComboBox.Text <> StrSoloChord Then
             If StrSoloChord <> "" Then
@@ -685,7 +684,7 @@ Public Class Form1
     ''' <summary>
     ''' The key handlers read the ChordsName set here to choose between single notes and a chord.
     ''' </summary>
-    Private Sub SoloComboBoxChords_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ChordsComboBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim cueText = "Chords List"
         Dim MuteKey As Boolean = False
         If ChordsComboBox.Text <> cueText Then
@@ -1213,12 +1212,12 @@ Public Class Form1
         txtInfoChords.Text = "Your Chords  :   "
         Me.Text = "Acordes Musicais  " & ApplicationTitle
 
-        Dim earlyIndex As Integer = 0
+        Dim noteIndex As Integer = 0
         For InnerPosition = 1 To (lblTeclas.Count - 1)
-            earlyIndex += 1
-            If earlyIndex <= 12 Then lblTeclas(InnerPosition).Text = DozeNotasComSustenidosEN(earlyIndex)
+            noteIndex += 1
+            If noteIndex <= 12 Then lblTeclas(InnerPosition).Text = DozeNotasComSustenidosEN(noteIndex)
             lblTeclas(InnerPosition).TextAlign = ContentAlignment.BottomCenter
-            If InnerPosition Mod 12 = 0 Then earlyIndex = 0
+            If InnerPosition Mod 12 = 0 Then noteIndex = 0
         Next
         ' DoEvents processes pending messages so the relabelled controls repaint before returning.
         Application.DoEvents()
@@ -1230,12 +1229,12 @@ Public Class Form1
         LblAcordesInfo.Text = "Lista de Acordes"
         txtInfoChords.Text = "O Seu Acorde :   "
         Me.Text = "Acordes Musicais  " & ApplicationTitle
-        Dim earlyIndex As Integer = 0
+        Dim noteIndex As Integer = 0
         For InnerPosition = 1 To (lblTeclas.Count - 1)
-            earlyIndex += 1
-            If earlyIndex <= 12 Then lblTeclas(InnerPosition).Text = DozeNotasComSustenidos(earlyIndex)
+            noteIndex += 1
+            If noteIndex <= 12 Then lblTeclas(InnerPosition).Text = DozeNotasComSustenidos(noteIndex)
             lblTeclas(InnerPosition).TextAlign = ContentAlignment.BottomCenter
-            If InnerPosition Mod 12 = 0 Then earlyIndex = 0
+            If InnerPosition Mod 12 = 0 Then noteIndex = 0
         Next
         Application.DoEvents()
         Return True
@@ -1246,12 +1245,12 @@ Public Class Form1
         LblAcordesInfo.Text = "Chords List"
         txtInfoChords.Text = "Your Chords  :   "
         Me.Text = "Acordes Musicais  " & ApplicationTitle
-        Dim earlyIndex As Integer = 0
+        Dim noteIndex As Integer = 0
         For InnerPosition = 1 To (lblTeclas.Count - 1)
-            earlyIndex += 1
-            If earlyIndex <= 12 Then lblTeclas(InnerPosition).Text = DozeNotasComBemóisEN(earlyIndex)
+            noteIndex += 1
+            If noteIndex <= 12 Then lblTeclas(InnerPosition).Text = DozeNotasComBemóisEN(noteIndex)
             lblTeclas(InnerPosition).TextAlign = ContentAlignment.BottomCenter
-            If InnerPosition Mod 12 = 0 Then earlyIndex = 0
+            If InnerPosition Mod 12 = 0 Then noteIndex = 0
         Next
         Application.DoEvents()
         Return True
@@ -1262,12 +1261,12 @@ Public Class Form1
         LblAcordesInfo.Text = "Lista de Acordes"
         txtInfoChords.Text = "O Seu Acorde :   "
         Me.Text = "Acordes Musicais  " & ApplicationTitle
-        Dim earlyIndex As Integer = 0
+        Dim noteIndex As Integer = 0
         For InnerPosition = 1 To (lblTeclas.Count - 1)
-            earlyIndex += 1
-            If earlyIndex <= 12 Then lblTeclas(InnerPosition).Text = DozeNotasComBemóis(earlyIndex)
+            noteIndex += 1
+            If noteIndex <= 12 Then lblTeclas(InnerPosition).Text = DozeNotasComBemóis(noteIndex)
             lblTeclas(InnerPosition).TextAlign = ContentAlignment.BottomCenter
-            If InnerPosition Mod 12 = 0 Then earlyIndex = 0
+            If InnerPosition Mod 12 = 0 Then noteIndex = 0
         Next
         Application.DoEvents()
         Return True

@@ -1,5 +1,4 @@
 Imports System.Runtime.InteropServices
-Imports System.Windows.Forms.AccessibleObject
 
 Public Class Form1
     ''' <summary>
@@ -1090,7 +1089,6 @@ Public Class Form1
             End If
         End If
     End Sub
-    'MouseEvent 05
 
     Private Sub lblChordsTeclas_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
 

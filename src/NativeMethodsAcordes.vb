@@ -2,7 +2,6 @@ Imports System.Security, System.Runtime.InteropServices
 
 <SuppressUnmanagedCodeSecurity()>
 Friend NotInheritable Class NativeMethodsAcordes
-    Inherits Attribute
 
     ''' <summary>
     ''' Device ID -1 opens the MIDI mapper instead of a specific output device.

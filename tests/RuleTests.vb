@@ -1,4 +1,4 @@
-''' <summary>The rules that the jobs rest on, where a fault could hide.</summary>
+''' <summary>The rules that those features rest on, where a fault could hide.</summary>
 Public Class RuleTests
 
     <Theory>

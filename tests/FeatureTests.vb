@@ -1,5 +1,5 @@
-''' <summary>One test a job of the program, through Form1 as the program starts it.</summary>
-Public Class JobTests
+''' <summary>One test for each thing that the program offers a user, through Form1 as the program starts it.</summary>
+Public Class FeatureTests
 
     <Fact>
     Sub Start_OpensTheKeyboardAndTheMidiMapper()
